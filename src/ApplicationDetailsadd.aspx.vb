@@ -7,7 +7,7 @@ Imports System.Collections
 Imports System.Collections.Specialized
 Imports System.Web.SessionState
 
-Partial Class ApplicationDetailsadd
+Partial Public Class ApplicationDetailsadd
     Inherits AspNetMaker9_Travel_System_Centralized
     Implements System.Web.SessionState.IRequiresSessionState
 
