@@ -100,11 +100,10 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             End Get
         End Property
 
-        ' Filter of this table's rows under the fixed parent
+        ' Filter of this table's rows under the fixed parent (both tables name the key ApplicationID)
         Public ReadOnly Property DetailFilter() As String
             Get
-                If CurrentMasterTable <> "Application" Then Return ""
-                Return IntegerFilter("ApplicationID", ApplicationID.SessionValue)
+                Return MasterFilter
             End Get
         End Property
 

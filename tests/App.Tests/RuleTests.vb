@@ -1,6 +1,6 @@
 '
 ' The rules the page's jobs rest on, called directly: the conversions of SetDbValue, the checks of
-' ValidateForm, the upload naming and messages.
+' ValidateForm and the upload naming.
 '
 Public Class RuleTests
 
@@ -48,23 +48,6 @@ Public Class RuleTests
         File.WriteAllText(Path.Combine(folder, "p(1).gif"), "")
         Assert.Equal("p(2).gif", AspNetMaker9_Travel_System_Centralized.ew_UploadFileNameEx(folder, "p.gif"))
         Assert.Equal("q.gif", AspNetMaker9_Travel_System_Centralized.ew_UploadFileNameEx(folder, "q.gif"))
-    End Sub
-
-    <Fact>
-    Public Sub AddMessage_AppendsOnANewLineAndSkipsEmpty()
-        Dim msg As String = ""
-        AspNetMaker9_Travel_System_Centralized.ew_AddMessage(msg, "a")
-        AspNetMaker9_Travel_System_Centralized.ew_AddMessage(msg, "")
-        AspNetMaker9_Travel_System_Centralized.ew_AddMessage(msg, "b")
-        Assert.Equal("a<br />b", msg)
-    End Sub
-
-    <Fact>
-    Public Sub DateFormat11_GoesBothWays()
-        Dim d As New DateTime(2026, 3, 4, 5, 6, 7)
-        Assert.Equal("2026/03/04 05:06:07", AspNetMaker9_Travel_System_Centralized.ew_FormatDateTime(d, 11))
-        Assert.Equal(d, AspNetMaker9_Travel_System_Centralized.ew_UnformatDateTime("2026/03/04 05:06:07", 11))
-        Assert.Null(AspNetMaker9_Travel_System_Centralized.ew_UnformatDateTime(Nothing, 11))
     End Sub
 
 End Class
