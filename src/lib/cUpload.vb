@@ -50,11 +50,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                     FileName = ""
                     FileSize = 0
                 Else
-                    Dim data(file.ContentLength - 1) As Byte
-                    Dim n As Integer = 0
-                    Do While n < data.Length
-                        n += file.InputStream.Read(data, n, data.Length - n)
-                    Loop
+                    Dim data As Byte() = New BinaryReader(file.InputStream).ReadBytes(file.ContentLength)
                     Value = data
                     FileName = Path.GetFileName(file.FileName)
                     FileSize = data.Length
