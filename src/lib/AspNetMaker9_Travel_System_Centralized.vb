@@ -5,6 +5,9 @@
 Partial Public Class AspNetMaker9_Travel_System_Centralized
     Inherits System.Web.UI.Page
 
+    ' Name of the site: its connection string, remembered-login cookie and session keys
+    Public Const EW_PROJECT_NAME As String = "Travel_System_Centralized"
+
     ' Row types
     Public Const EW_ROWTYPE_VIEW As Integer = 1
     Public Const EW_ROWTYPE_ADD As Integer = 2

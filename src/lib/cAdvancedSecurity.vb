@@ -10,7 +10,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         Public Const EW_USER_LEVEL_ADMIN As Integer = -1
 
-        Private Const SESSION_PREFIX As String = "Travel_System_Centralized_"
+        Private Const SESSION_PREFIX As String = EW_PROJECT_NAME & "_"
 
         Public CurrentUserID As Object
 
@@ -25,7 +25,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         ' Sign in from the remembered-login cookie (autologin, username, password)
         Public Function AutoLogin() As Boolean
-            Dim cookie As HttpCookie = HttpContext.Current.Request.Cookies("Travel_System_Centralized")
+            Dim cookie As HttpCookie = HttpContext.Current.Request.Cookies(EW_PROJECT_NAME)
             If cookie Is Nothing OrElse cookie("autologin") <> "autologin" Then Return False
             Dim cmd As New SqlCommand("SELECT [UserID], [Password], [UserLevel] FROM [dbo].[Users] WHERE [UserName] = @UserName", Conn.Conn)
             cmd.Parameters.AddWithValue("@UserName", Convert.ToString(cookie("username")))

@@ -31,7 +31,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         Private m_Fields() As cField
 
-        Private Const SESSION_PREFIX As String = "Travel_System_Centralized_ApplicationDetails_"
+        Private Const SESSION_PREFIX As String = EW_PROJECT_NAME & "_ApplicationDetails_"
 
         Public Sub New(ByVal page As AspNetMakerPage)
             DetailsID = New cField(TableVar, "DetailsID", TypeCode.Int32, "Details ID")

@@ -14,7 +14,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Private m_TempReader As SqlDataReader
 
         Public Sub New()
-            Conn = New SqlConnection(Configuration.ConfigurationManager.ConnectionStrings("Travel_System_Centralized").ConnectionString)
+            Conn = New SqlConnection(Configuration.ConfigurationManager.ConnectionStrings(EW_PROJECT_NAME).ConnectionString)
             Conn.Open()
         End Sub
 

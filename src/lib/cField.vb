@@ -106,10 +106,10 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         ' Kept in the session (the master key of a detail table)
         Public Property SessionValue() As Object
             Get
-                Return ew_Session("Travel_System_Centralized_" & TblVar & "_" & FldName & "_SessionValue")
+                Return ew_Session(EW_PROJECT_NAME & "_" & TblVar & "_" & FldName & "_SessionValue")
             End Get
             Set(ByVal v As Object)
-                ew_Session("Travel_System_Centralized_" & TblVar & "_" & FldName & "_SessionValue") = v
+                ew_Session(EW_PROJECT_NAME & "_" & TblVar & "_" & FldName & "_SessionValue") = v
             End Set
         End Property
 

@@ -32,7 +32,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         Private ReadOnly Property SessionKey() As String
             Get
-                Return "Travel_System_Centralized_" & TblVar & "_" & FldVar & "_" & Index & "_"
+                Return EW_PROJECT_NAME & "_" & TblVar & "_" & FldVar & "_" & Index & "_"
             End Get
         End Property
 
