@@ -1217,7 +1217,7 @@ Partial Public Class ApplicationDetailsadd
                 ApplicationDetails.Sort.SetDbValue(RsNew, ApplicationDetails.Sort.CurrentValue, System.DBNull.Value, False)
 
                 ' Field Show
-                ApplicationDetails.Show.SetDbValue(RsNew, If(ApplicationDetails.Show.CurrentValue <> "" AndAlso IsDBNull(ApplicationDetails.Show.CurrentValue) = False, True, False), System.DBNull.Value, False)
+                ApplicationDetails.Show.SetDbValue(RsNew, ew_ConvertToBool(ApplicationDetails.Show.CurrentValue), System.DBNull.Value, False)
 
                 ' UserID_Add
                 ApplicationDetails.UserID_Add.DbValue = CurrentUserID() ' Set to current user id

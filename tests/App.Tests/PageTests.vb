@@ -194,6 +194,9 @@ Public Class PageTests
         End Using
         Assert.Equal(New Byte() {1, 2, 3}, File.ReadAllBytes(Path.Combine(Root, "src", "upload", photo)))
         Assert.Contains("<p class=""ewSuccessMessage"">Add succeeded</p>", Body(GetPage(browser, "")))
+        ' The Show list's "0" (No) option stores the row hidden
+        Post(browser, {"x_ApplicationID", CStr(app), "x_Tittle_AR", title & "0", "x_TabName_AR", "t", "x_Sort", "1", "x_Show", "0", "a_Photo", "3"})
+        Assert.False(CBool(Sql("SELECT [Show] FROM [dbo].[ApplicationDetails] WHERE [Tittle_AR] = @p0", title & "0")))
     End Sub
 
     <Fact>
@@ -211,6 +214,14 @@ Public Class PageTests
         GetPage(browser, "?DetailsID=" & source)
         Post(browser, {"x_ApplicationID", CStr(app), "x_Tittle_AR", name & "c", "x_TabName_AR", "t", "x_Sort", "1", "a_Photo", "1"})
         Assert.Equal(name & ".gif", Sql("SELECT [Photo] FROM [dbo].[ApplicationDetails] WHERE [Tittle_AR] = @p0", name & "c"))
+        Assert.True(File.Exists(Path.Combine(Root, "src", "upload", name & ".gif")))
+        ' A copy that replaces or removes the photo leaves the source row's file in place
+        GetPage(browser, "?DetailsID=" & source)
+        Post(browser, {"x_ApplicationID", CStr(app), "x_Tittle_AR", name & "d", "x_TabName_AR", "t", "x_Sort", "1", "a_Photo", "3"}, name & "d.gif", {8})
+        GetPage(browser, "?DetailsID=" & source)
+        Post(browser, {"x_ApplicationID", CStr(app), "x_Tittle_AR", name & "e", "x_TabName_AR", "t", "x_Sort", "1", "a_Photo", "2"})
+        Assert.Equal(name & "d.gif", Sql("SELECT [Photo] FROM [dbo].[ApplicationDetails] WHERE [Tittle_AR] = @p0", name & "d"))
+        Assert.Equal(DBNull.Value, Sql("SELECT [Photo] FROM [dbo].[ApplicationDetails] WHERE [Tittle_AR] = @p0", name & "e"))
         Assert.True(File.Exists(Path.Combine(Root, "src", "upload", name & ".gif")))
     End Sub
 
