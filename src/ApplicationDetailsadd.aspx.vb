@@ -1118,10 +1118,8 @@ Partial Public Class ApplicationDetailsadd
             End If
 
             ' Check file size
-            If ApplicationDetails.Photo.Upload.FileSize > 0 AndAlso ApplicationDetails.Photo.Upload.FileSize > 2000000 Then
-                If ApplicationDetails.Photo.Upload.FileSize > 2000000 Then
-                    ew_AddMessage(gsFormError, Language.Phrase("MaxFileSize").Replace("%s", Convert.ToString(2000000)))
-                End If
+            If ApplicationDetails.Photo.Upload.FileSize > 2000000 Then
+                ew_AddMessage(gsFormError, Language.Phrase("MaxFileSize").Replace("%s", Convert.ToString(2000000)))
             End If
 
             ' Check if required fields
