@@ -374,7 +374,7 @@ Partial Public Class ApplicationDetailsadd
             SetUpMasterParms()
 
             If ew_NotEmpty(ObjForm.GetValue("a_add")) Then ' Process form if post back
-                ApplicationDetails.CurrentAction = CStr(ObjForm.GetValue("a_add")) ' Get form action
+                ApplicationDetails.CurrentAction = ObjForm.GetValue("a_add") ' Get form action
                 ' The key stored by SetKey on the earlier copy request decides whether a source
                 ' row is loaded. With no key, CopyRecord is False.
                 CopyRecord = LoadOldRecord() ' Load old recordset
@@ -722,7 +722,7 @@ Partial Public Class ApplicationDetailsadd
                 If ew_NotEmpty(ApplicationDetails.ApplicationID.CurrentValue) Then
                     ' The stored id is shown by application name. With no matching row the raw id
                     ' is shown, and an empty id shows as DBNull.
-                    sFilterWrk = "[ApplicationID] = " & ew_AdjustSql(ApplicationDetails.ApplicationID.CurrentValue) & ""
+                    sFilterWrk = "[ApplicationID] = " & ew_AdjustSql(ApplicationDetails.ApplicationID.CurrentValue)
                     sSqlWrk = "SELECT [ApplicationName] FROM [dbo].[Application]"
                     sWhereWrk = ""
                     If sFilterWrk <> "" Then
@@ -797,7 +797,7 @@ Partial Public Class ApplicationDetailsadd
 
                 ' UserID_Add
                 If ew_NotEmpty(ApplicationDetails.UserID_Add.CurrentValue) Then
-                    sFilterWrk = "[UserID] = " & ew_AdjustSql(ApplicationDetails.UserID_Add.CurrentValue) & ""
+                    sFilterWrk = "[UserID] = " & ew_AdjustSql(ApplicationDetails.UserID_Add.CurrentValue)
                     sSqlWrk = "SELECT [FullName] FROM [dbo].[Users]"
                     sWhereWrk = ""
                     If sFilterWrk <> "" Then
@@ -826,7 +826,7 @@ Partial Public Class ApplicationDetailsadd
 
                 ' UserID_Edit
                 If ew_NotEmpty(ApplicationDetails.UserID_Edit.CurrentValue) Then
-                    sFilterWrk = "[UserID] = " & ew_AdjustSql(ApplicationDetails.UserID_Edit.CurrentValue) & ""
+                    sFilterWrk = "[UserID] = " & ew_AdjustSql(ApplicationDetails.UserID_Edit.CurrentValue)
                     sSqlWrk = "SELECT [FullName] FROM [dbo].[Users]"
                     sWhereWrk = ""
                     If sFilterWrk <> "" Then
@@ -974,9 +974,10 @@ Partial Public Class ApplicationDetailsadd
                     ' index 0, so the list starts unselected. Each entry maps "0" to the stored
                     ' value and "1" to the caption. An empty ApplicationID is rejected by
                     ' ValidateForm as a required field.
-                    alwrk.Insert(0, New System.Collections.Specialized.OrderedDictionary())
-                    DirectCast(alwrk(0), System.Collections.Specialized.OrderedDictionary).Add("0", "")
-                    DirectCast(alwrk(0), System.Collections.Specialized.OrderedDictionary).Add("1", Language.Phrase("PleaseSelect"))
+                    odwrk = New OrderedDictionary
+                    odwrk.Add("0", "")
+                    odwrk.Add("1", Language.Phrase("PleaseSelect"))
+                    alwrk.Insert(0, odwrk)
                     ApplicationDetails.ApplicationID.EditValue = alwrk
                 End If
 
@@ -1030,11 +1031,11 @@ Partial Public Class ApplicationDetailsadd
                 alwrk = New ArrayList
                 ' The Show list holds two entries, "1" for yes and "0" for no. The field's tag
                 ' captions replace the default words when they are set.
-                odwrk = New System.Collections.Specialized.OrderedDictionary
+                odwrk = New OrderedDictionary
                 odwrk.Add("0", "1")
                 odwrk.Add("1", IIf(ew_NotEmpty(ApplicationDetails.Show.FldTagCaption(1)), ApplicationDetails.Show.FldTagCaption(1), "Yes"))
                 alwrk.Add(odwrk)
-                odwrk = New System.Collections.Specialized.OrderedDictionary
+                odwrk = New OrderedDictionary
                 odwrk.Add("0", "0")
                 odwrk.Add("1", IIf(ew_NotEmpty(ApplicationDetails.Show.FldTagCaption(2)), ApplicationDetails.Show.FldTagCaption(2), "No"))
                 alwrk.Add(odwrk)
@@ -1159,12 +1160,12 @@ Partial Public Class ApplicationDetailsadd
         '
         ' Add record
         '
-        Public Function AddRow(ByVal RsOld As System.Collections.Specialized.OrderedDictionary) As Boolean
+        Public Function AddRow(ByVal RsOld As OrderedDictionary) As Boolean
             ' Builds the column dictionary from CurrentValue, lets Row_Inserting veto it, stores
             ' the photo file, inserts and reads back the new key. Returns False when any step
             ' fails or is cancelled, and FailureMessage then holds the reason.
             Dim bInsertRow As Boolean
-            Dim RsNew As New System.Collections.Specialized.OrderedDictionary
+            Dim RsNew As New OrderedDictionary
 
             Try
 
