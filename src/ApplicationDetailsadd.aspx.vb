@@ -51,8 +51,6 @@ Partial Public Class ApplicationDetailsadd
         Implements IDisposable
 
         ' Used by system generated functions
-        Private RsWrk As ArrayList
-
         Private drWrk As System.Data.Common.DbDataReader
 
         Private sSqlWrk As String
@@ -61,13 +59,9 @@ Partial Public Class ApplicationDetailsadd
 
         Private sFilterWrk As String
 
-        Private arwrk() As String
-
         Private alwrk As ArrayList
 
         Private odwrk As OrderedDictionary
-
-        Private armultiwrk() As String
 
         Public PageHeader As String = ""
 
