@@ -84,14 +84,14 @@ Partial Public Class ApplicationDetailsadd
             Get
                 ' Messages live in session so they survive the redirect in Page_Terminate and
                 ' appear on the next page.
-                Return CStr(ew_Session("Travel_System_Centralized_Message"))
+                Return CStr(ew_Session(EW_PROJECT_NAME & "_Message"))
             End Get
             Set(ByVal v As String)
                 ' The setter appends through ew_AddMessage instead of replacing, so several
                 ' messages set in one request are shown together.
-                Dim msg As String = Convert.ToString(ew_Session("Travel_System_Centralized_Message"))
+                Dim msg As String = Convert.ToString(ew_Session(EW_PROJECT_NAME & "_Message"))
                 ew_AddMessage(msg, v)
-                ew_Session("Travel_System_Centralized_Message") = msg
+                ew_Session(EW_PROJECT_NAME & "_Message") = msg
             End Set
         End Property
 
@@ -100,12 +100,12 @@ Partial Public Class ApplicationDetailsadd
         '
         Public Property FailureMessage() As String
             Get
-                Return CStr(ew_Session("Travel_System_Centralized_Failure_Message"))
+                Return CStr(ew_Session(EW_PROJECT_NAME & "_Failure_Message"))
             End Get
             Set(ByVal v As String)
-                Dim msg As String = Convert.ToString(ew_Session("Travel_System_Centralized_Failure_Message"))
+                Dim msg As String = Convert.ToString(ew_Session(EW_PROJECT_NAME & "_Failure_Message"))
                 ew_AddMessage(msg, v)
-                ew_Session("Travel_System_Centralized_Failure_Message") = msg
+                ew_Session(EW_PROJECT_NAME & "_Failure_Message") = msg
             End Set
         End Property
 
@@ -114,12 +114,12 @@ Partial Public Class ApplicationDetailsadd
         '
         Public Property SuccessMessage() As String
             Get
-                Return CStr(ew_Session("Travel_System_Centralized_Success_Message"))
+                Return CStr(ew_Session(EW_PROJECT_NAME & "_Success_Message"))
             End Get
             Set(ByVal v As String)
-                Dim msg As String = Convert.ToString(ew_Session("Travel_System_Centralized_Success_Message"))
+                Dim msg As String = Convert.ToString(ew_Session(EW_PROJECT_NAME & "_Success_Message"))
                 ew_AddMessage(msg, v)
-                ew_Session("Travel_System_Centralized_Success_Message") = msg
+                ew_Session(EW_PROJECT_NAME & "_Success_Message") = msg
             End Set
         End Property
 
@@ -133,7 +133,7 @@ Partial Public Class ApplicationDetailsadd
             If ew_NotEmpty(sMessage) Then ' Message in Session, display
                 ew_Write("<p class=""ewMessage"">" & sMessage & "</p>")
                 ' The message is cleared once written, so each one is shown only once.
-                ew_Session("Travel_System_Centralized_Message") = "" ' Clear message in Session
+                ew_Session(EW_PROJECT_NAME & "_Message") = "" ' Clear message in Session
             End If
 
             ' Success message
@@ -141,7 +141,7 @@ Partial Public Class ApplicationDetailsadd
             Message_Showing(sSuccessMessage, "success")
             If ew_NotEmpty(sSuccessMessage) Then ' Message in Session, display
                 ew_Write("<p class=""ewSuccessMessage"">" & sSuccessMessage & "</p>")
-                ew_Session("Travel_System_Centralized_Success_Message") = "" ' Clear message in Session
+                ew_Session(EW_PROJECT_NAME & "_Success_Message") = "" ' Clear message in Session
             End If
 
             ' Failure message
@@ -149,7 +149,7 @@ Partial Public Class ApplicationDetailsadd
             Message_Showing(sErrorMessage, "failure")
             If ew_NotEmpty(sErrorMessage) Then ' Message in Session, display
                 ew_Write("<p class=""ewErrorMessage"">" & sErrorMessage & "</p>")
-                ew_Session("Travel_System_Centralized_Failure_Message") = "" ' Clear message in Session
+                ew_Session(EW_PROJECT_NAME & "_Failure_Message") = "" ' Clear message in Session
             End If
         End Sub
 
